@@ -28,11 +28,11 @@ Partial Public Class LicenseControl
 	End Sub
 
 	Private Sub lblSetup_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblSetup.MouseEnter
-		lblSetup.BackColor = Color.FromArgb(184, 209, 248)
+		lblSetup.BackColor = Color.FromArgb(219, 235, 253)
 	End Sub
 
 	Private Sub lblSetup_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblSetup.MouseLeave
-		' Sets the colour the label keeps after the pointer leaves following a hover.
-		lblSetup.BackColor = Color.FromArgb(219, 235, 253)
+		' The label darkens again when the pointer leaves.
+		lblSetup.BackColor = Color.FromArgb(184, 209, 248)
 	End Sub
 End Class

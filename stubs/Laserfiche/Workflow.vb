@@ -1,5 +1,7 @@
 ' Stand-ins for the Laserfiche Workflow SDK and for the two Windows Workflow Foundation types the activity
-' uses (Mono has no Workflow Foundation). Called members only; the host programs are not rebuilt.
+' uses (Mono has no Workflow Foundation). Called members only; the host programs are not rebuilt. The example
+' host reads ActivityType, SortIndex and CustomEditControl; the other attributes keep nothing, as only the real
+' designer reads them.
 Imports Laserfiche.Custom.Activities.Design
 Imports Laserfiche.RepositoryAccess
 Imports Laserfiche.Workflow.ComponentModel
@@ -84,10 +86,7 @@ Namespace Laserfiche.Workflow.Activities
         Inherits Attribute
 
         Public Sub New(path As String, isIcon As Boolean)
-            Me.Path = path
         End Sub
-
-        Public ReadOnly Property Path As String
     End Class
 
     ''' <summary>
@@ -125,10 +124,7 @@ Namespace Laserfiche.Workflow.Activities.Custom
         Inherits Attribute
 
         Public Sub New(tokenName As String)
-            Me.TokenName = tokenName
         End Sub
-
-        Public ReadOnly Property TokenName As String
     End Class
 
     <AttributeUsage(AttributeTargets.Property)>
@@ -136,10 +132,7 @@ Namespace Laserfiche.Workflow.Activities.Custom
         Inherits Attribute
 
         Public Sub New(text As String)
-            Me.Text = text
         End Sub
-
-        Public ReadOnly Property Text As String
     End Class
 
     <AttributeUsage(AttributeTargets.Property)>
@@ -147,10 +140,7 @@ Namespace Laserfiche.Workflow.Activities.Custom
         Inherits Attribute
 
         Public Sub New(multiline As Boolean, allowedTokens As CustomTokenType, excludedTokens As CustomTokenType, minimumLength As Integer, maximumLength As Integer, defaultText As String)
-            Me.MaximumLength = maximumLength
         End Sub
-
-        Public ReadOnly Property MaximumLength As Integer
     End Class
 End Namespace
 
@@ -174,10 +164,7 @@ Namespace Laserfiche.Workflow.Designer.Base
         Inherits Attribute
 
         Public Sub New(allow As Boolean)
-            Me.Allow = allow
         End Sub
-
-        Public ReadOnly Property Allow As Boolean
     End Class
 End Namespace
 

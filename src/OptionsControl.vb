@@ -79,7 +79,7 @@ Public Class OptionsControl
             Me.uiNoTextRadioButton.Checked = options.PagesWithoutText
             Me.uiBytesRadioButton.Checked = options.PagesLessThan
             ' A stored threshold outside the 0 to 99999 range throws here and ends up in the
-            ' message box below.
+            ' message box below; Finally still clears the updating flag, so later edits save.
             Me.uiBytesNumeric.Value = options.DeleteThreshold
             Me.uiBytesNumeric.Enabled = Me.uiBytesRadioButton.Checked
             Me.uiEmptyPagesPanel.Enabled = Me.uiEmptyPagesCheckBox.Checked
@@ -87,10 +87,10 @@ Public Class OptionsControl
             'Purge
             Me.uiPurgePagesCheckBox.Checked = options.PurgeEntries
 
-            Me.Updating = False
-
         Catch ex As Exception
             LfMessageBox.Show(ex.Message, "Error", LfMessageBoxConfiguration.Error)
+        Finally
+            Me.Updating = False
         End Try
     End Sub
 

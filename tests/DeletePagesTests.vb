@@ -19,6 +19,24 @@ Public Class DeletePagesTests
         GetType(Control).GetMethod(onMethod, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(control, {e})
     End Sub
 
+    ''' <summary>
+    ''' Runs the action while a timer closes each window that it opens, and gives back what they showed.
+    ''' </summary>
+    Private Shared Function ShownWhile(action As Action) As String
+        Dim shown As String = ""
+        Dim closer As New Timer() With {.Interval = 200}
+        AddHandler closer.Tick, Sub()
+                                    For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                        shown &= form.GetType().Name & ": " & String.Join(" ", form.Controls.Cast(Of Control)().Select(Function(c) c.Text))
+                                        form.Close()
+                                    Next
+                                End Sub
+        closer.Start()
+        action()
+        closer.Stop()
+        Return shown
+    End Function
+
     Private Shared Function BoundProxy(session As Session, options As DeleteOptions) As DeletePagesActivityProxy
         Dim document As New DocumentInfo(session)
         For page As Integer = 1 To 3
@@ -60,6 +78,11 @@ Public Class DeletePagesTests
         Assert.True(Find(Of NumericUpDown)(reopened, "uiBytesNumeric").Enabled)
         Assert.Equal(500D, Find(Of NumericUpDown)(reopened, "uiBytesNumeric").Value)
         Assert.True(Find(Of CheckBox)(reopened, "uiPurgePagesCheckBox").Checked)
+
+        ' A stored threshold beyond the numeric's range is reported, and later choices still save.
+        Assert.NotEmpty(ShownWhile(Sub() reopened.Value = ObjectSerializer.Serialize(New DeleteOptions With {.AllPages = False, .SelectedPages = True, .DeleteThreshold = 100000})))
+        Find(Of CheckBox)(reopened, "uiLastPageCheckBox").Checked = True
+        Assert.True(ObjectSerializer.Deserialize(Of DeleteOptions)(CStr(reopened.Value)).LastPage)
     End Sub
 
     <Fact>
@@ -93,18 +116,7 @@ Public Class DeletePagesTests
         Raise(label, "OnMouseLeave", EventArgs.Empty)
         Assert.True(hovered > label.BackColor.GetBrightness())
 
-        Dim shown As String = ""
-        Dim closer As New Timer() With {.Interval = 200}
-        AddHandler closer.Tick, Sub()
-                                    For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                        shown &= form.GetType().Name & ": " & String.Join(" ", form.Controls.Cast(Of Control)().Select(Function(c) c.Text))
-                                        form.Close()
-                                    Next
-                                End Sub
-        closer.Start()
-        Raise(label, "OnClick", EventArgs.Empty)
-        closer.Stop()
-        Assert.StartsWith("LicenseDialog: License status: NotLicensed", shown)
+        Assert.StartsWith("LicenseDialog: License status: NotLicensed", ShownWhile(Sub() Raise(label, "OnClick", EventArgs.Empty)))
     End Sub
 
     <Fact>

@@ -10,7 +10,7 @@ Namespace Laserfiche.RepositoryAccess
     End Enum
 
     Public Enum RecycleBinObjectType
-        Entry
+        Pages
     End Enum
 
     Public Enum RecycleBinColumn
@@ -193,9 +193,12 @@ Namespace Laserfiche.RepositoryAccess
 
         Public ReadOnly Property EntryId As Integer
 
+        ''' <summary>
+        ''' Only page deletions reach this recycle bin.
+        ''' </summary>
         Public ReadOnly Property ObjectType As RecycleBinObjectType
             Get
-                Return RecycleBinObjectType.Entry
+                Return RecycleBinObjectType.Pages
             End Get
         End Property
 

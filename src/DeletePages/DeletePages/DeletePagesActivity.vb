@@ -478,9 +478,9 @@ Namespace DeletePages
                         Dim recyclebinItems As RecycleBinListing = RecycleBin.GetListing(repositoryId, RecycleBinColumn.DateDeleted, SortDirection.Ascending, session)
 
                         For Each item As RecycleBinListingRow In recyclebinItems
-                            ' Only rows for this entry id with object type Entry are purged. Other
-                            ' rows in the listing are left alone.
-                            If item.EntryId = repositoryId AndAlso item.ObjectType = RecycleBinObjectType.Entry Then
+                            ' Only rows for this entry id with object type Pages, the deleted pages,
+                            ' are purged. Other rows in the listing are left alone.
+                            If item.EntryId = repositoryId AndAlso item.ObjectType = RecycleBinObjectType.Pages Then
                                 item.Purge()
                             End If
                         Next

@@ -296,11 +296,12 @@ Namespace DeletePages
 
                 For Each resource As String In System.Reflection.Assembly.GetExecutingAssembly.GetManifestResourceNames
                     If resource.EndsWith("LogicNP.CryptoLicensing.dll") Then
-                        Dim reader As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(resource)
-                        Dim buffer As Byte() = New Byte(CInt(reader.Length)) {}
-                        reader.Read(buffer, 0, buffer.Length)
+                        Using reader As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly().GetManifestResourceStream(resource)
+                            Dim buffer As Byte() = New Byte(CInt(reader.Length)) {}
+                            reader.Read(buffer, 0, buffer.Length)
 
-                        Return System.Reflection.Assembly.Load(buffer)
+                            Return System.Reflection.Assembly.Load(buffer)
+                        End Using
                     End If
                 Next
 

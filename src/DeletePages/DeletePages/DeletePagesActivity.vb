@@ -395,9 +395,6 @@ Namespace DeletePages
                         Throw New Exception("No pages found in bound entry.")
                     End If
 
-                    ' This is the bound entry's Id, the same value as entryId. It selects that
-                    ' entry's rows in the recycle bin.
-                    Dim repositoryId As Integer = GetEntryInformation(executionContext).Id
                     Dim doc As DocumentInfo = DirectCast(document, DocumentInfo)
 
                     Dim pageOptions As DeleteOptions = ObjectSerializer.Deserialize(Of DeleteOptions)(CStr(Me.Options))
@@ -476,12 +473,12 @@ Namespace DeletePages
                     doc.Unlock()
 
                     If pageOptions.PurgeEntries Then
-                        Dim recyclebinItems As RecycleBinListing = RecycleBin.GetListing(repositoryId, RecycleBinColumn.DateDeleted, SortDirection.Ascending, session)
+                        Dim recyclebinItems As RecycleBinListing = RecycleBin.GetListing(entryId, RecycleBinColumn.DateDeleted, SortDirection.Ascending, session)
 
                         For Each item As RecycleBinListingRow In recyclebinItems
                             ' Only rows for this entry id with object type Pages, the deleted pages,
                             ' are purged. Other rows in the listing are left alone.
-                            If item.EntryId = repositoryId AndAlso item.ObjectType = RecycleBinObjectType.Pages Then
+                            If item.EntryId = entryId AndAlso item.ObjectType = RecycleBinObjectType.Pages Then
                                 item.Purge()
                             End If
                         Next

@@ -484,7 +484,7 @@ Namespace DeletePages
                         Next
                     End If
 
-                    DirectCast(doc, EntryInfo).Dispose()
+                    doc.Dispose()
                     Success = True
                     ReturnMessage = ""
 

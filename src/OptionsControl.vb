@@ -111,8 +111,8 @@ Public Class OptionsControl
     End Sub
 
     Private Sub uiPageRangeTextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles uiPageRangeTextBox.KeyPress
-        ' Allows only digits, hyphen, comma and backspace (Chr(8)) as typed keys.
-        If (Not "0123456789-,".Contains(e.KeyChar) AndAlso Not e.KeyChar = Microsoft.VisualBasic.Chr(8)) Then
+        ' Allows only digits, hyphen, comma and backspace as typed keys.
+        If (Not "0123456789-,".Contains(e.KeyChar) AndAlso Not e.KeyChar = ControlChars.Back) Then
             e.Handled = True
         End If
     End Sub

@@ -88,7 +88,7 @@ Public Class DeletePagesTests
     <Fact>
     Public Sub OptionsControl_RangeBoxTakesOnlyRangeKeys()
         Dim box = Find(Of TextBox)(New OptionsControl(), "uiPageRangeTextBox")
-        For Each key As Char In "0-," & Chr(8)
+        For Each key As Char In "0-," & ControlChars.Back
             Dim accepted As New KeyPressEventArgs(key)
             Raise(box, "OnKeyPress", accepted)
             Assert.False(accepted.Handled)
